@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Form1 in this process: Application.StartupPath is the test host's folder, so the settings file
-''' is written there and removed again.
+''' is written there and removed again, with the Errors folder that Form1 makes.
 ''' </summary>
 Public Class SettingsWindowTests
     Private Shared Function Open() As Form1
@@ -35,6 +35,7 @@ Public Class SettingsWindowTests
             Assert.Equal(saved, System.IO.File.ReadAllText(file))
         Finally
             Directory.Delete(dir, True)
+            Directory.Delete(Path.Combine(Application.StartupPath, "Errors"), True)
         End Try
     End Sub
 End Class
