@@ -1,6 +1,3 @@
-Imports System.Net
-Imports System.Net.Sockets
-
 ''' <summary>
 ''' Runs the built OlMail.exe under mono, as a user would, with RunData\OlMail.xml beside it, against
 ''' Python's own debugging SMTP server, which prints each message it receives.
