@@ -153,6 +153,10 @@ Public Class EMail
             ' Failures are only logged, never rethrown, so the caller cannot tell a failed send
             ' from a successful one.
             WriteError("Email.Send   " & ex.Message & vbCrLf & "SMTP: " & msSMTPServer & "Port: " & mnPort)
+        Finally
+            ' Disposing the message closes its attachment files.
+            msg.Dispose()
+            smtp.Dispose()
         End Try
     End Sub
 End Class

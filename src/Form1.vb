@@ -174,16 +174,14 @@ Public Class Form1
                 .SecurityRequiredAtSMTPServer = chkSecurity.Checked
                 .From = txtFrom.Text
                 .SMTPServer = txtSMTP.Text
-                ' A non-numeric port throws here, skipping all argument parsing, yet Send below
-                ' still runs.
-                .Port = CInt(txtPort.Text)
+                ' An empty or non-numeric port reads as 0, which Port turns into 25.
+                .Port = Val(txtPort.Text)
 
                 For aCnt = 0 To Args.GetUpperBound(0)
                     If String.IsNullOrEmpty(Args(aCnt).ToString) = False Then
-                        ' The key is taken before trimming, so a space after a caret leaves the
-                        ' argument unmatched and ignored. An argument under two characters throws
-                        ' and ends parsing.
-                        ArgType = Args(aCnt).ToString.ToUpperInvariant.Substring(0, 2)
+                        ' The key is taken after trimming, so a space after a caret is allowed. An
+                        ' argument under two characters throws and ends parsing.
+                        ArgType = Args(aCnt).ToString.Trim.ToUpperInvariant.Substring(0, 2)
 
                      
                         Select Case ArgType
@@ -191,7 +189,7 @@ Public Class Form1
                                 If String.IsNullOrEmpty(Args(aCnt).ToString.Trim.Substring(3)) = False Then
                                     MultipleAddress = Args(aCnt).ToString.Trim.Substring(3)
                                     If String.IsNullOrEmpty(MultipleAddress) = False Then
-                                        For Each SingleAddress In MultipleAddress.Trim.Split(";"c)
+                                        For Each SingleAddress In MultipleAddress.Trim.Split({";"c}, StringSplitOptions.RemoveEmptyEntries)
                                             ' toCount is never reset, so only the first address
                                             ' across all TO arguments becomes ToAddress; every
                                             ' later one goes to CC.

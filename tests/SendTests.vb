@@ -48,8 +48,9 @@ Public Class SendTests
 
     <Fact>
     Public Sub SendsToCcSubjectBodyAndAttachments()
+        ' A trailing ";" adds no empty Cc, and a space after a caret still names the key.
         Dim msg = Received("127.0.0.1", False,
-            "^TO:alice@example.test;bob@example.test ^SJ:Hello there ^BO:Body text ^AT:" &
+            "^TO:alice@example.test;bob@example.test; ^ SJ:Hello there ^BO:Body text ^AT:" &
             Attachment("olmail-a.txt") & "," & Attachment("olmail-b.txt"))
         Assert.Equal(1, msg.Split({"MESSAGE FOLLOWS"}, StringSplitOptions.None).Length - 1)
         Assert.Contains("'From: me@example.test'", msg)
