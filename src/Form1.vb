@@ -178,16 +178,16 @@ Public Class Form1
                 .Port = Val(txtPort.Text)
 
                 For aCnt = 0 To Args.GetUpperBound(0)
-                    If String.IsNullOrEmpty(Args(aCnt).ToString) = False Then
+                    If String.IsNullOrEmpty(Args(aCnt)) = False Then
                         ' The key is taken after trimming, so a space after a caret is allowed. An
                         ' argument under two characters throws and ends parsing.
-                        ArgType = Args(aCnt).ToString.Trim.ToUpperInvariant.Substring(0, 2)
+                        ArgType = Args(aCnt).Trim.ToUpperInvariant.Substring(0, 2)
 
                      
                         Select Case ArgType
                             Case "TO"
-                                If String.IsNullOrEmpty(Args(aCnt).ToString.Trim.Substring(3)) = False Then
-                                    MultipleAddress = Args(aCnt).ToString.Trim.Substring(3)
+                                If String.IsNullOrEmpty(Args(aCnt).Trim.Substring(3)) = False Then
+                                    MultipleAddress = Args(aCnt).Trim.Substring(3)
                                     If String.IsNullOrEmpty(MultipleAddress) = False Then
                                         For Each SingleAddress In MultipleAddress.Trim.Split({";"c}, StringSplitOptions.RemoveEmptyEntries)
                                             ' toCount is never reset, so only the first address
@@ -206,8 +206,8 @@ Public Class Form1
                                 End If
 
                             Case "AT"
-                                If String.IsNullOrEmpty(Args(aCnt).ToString.Trim.Substring(3)) = False Then
-                                    MultipleAddress = Args(aCnt).ToString.Trim.Substring(3)
+                                If String.IsNullOrEmpty(Args(aCnt).Trim.Substring(3)) = False Then
+                                    MultipleAddress = Args(aCnt).Trim.Substring(3)
                                     ' Attachments are split on commas, addresses on semicolons.
                                     For Each SingleAddress In MultipleAddress.Trim.Split(","c)
                                         .Attachment = SingleAddress
@@ -215,37 +215,37 @@ Public Class Form1
                                 End If
 
                             Case "FR"
-                                If String.IsNullOrEmpty(Args(aCnt).ToString.Trim.Substring(3)) = False Then
-                                    .From = Args(aCnt).ToString.Trim.Substring(3)
+                                If String.IsNullOrEmpty(Args(aCnt).Trim.Substring(3)) = False Then
+                                    .From = Args(aCnt).Trim.Substring(3)
                                 End If
 
                             Case "SJ"
-                                If String.IsNullOrEmpty(Args(aCnt).ToString.Trim.Substring(3)) = False Then
-                                    .Subject = Args(aCnt).ToString.Trim.Substring(3)
+                                If String.IsNullOrEmpty(Args(aCnt).Trim.Substring(3)) = False Then
+                                    .Subject = Args(aCnt).Trim.Substring(3)
                                 End If
 
                             Case "BO"
-                                If String.IsNullOrEmpty(Args(aCnt).ToString.Trim.Substring(3)) = False Then
-                                    .Body = Args(aCnt).ToString.Trim.Substring(3)
+                                If String.IsNullOrEmpty(Args(aCnt).Trim.Substring(3)) = False Then
+                                    .Body = Args(aCnt).Trim.Substring(3)
                                 End If
 
                             Case "SM"
-                                If String.IsNullOrEmpty(Args(aCnt).ToString.Trim.Substring(3)) = False Then
-                                    .SMTPServer = Args(aCnt).ToString.Trim.Substring(3)
+                                If String.IsNullOrEmpty(Args(aCnt).Trim.Substring(3)) = False Then
+                                    .SMTPServer = Args(aCnt).Trim.Substring(3)
                                 End If
 
                             Case "PR"
-                                If String.IsNullOrEmpty(Args(aCnt).ToString.Trim.Substring(3)) = False Then
-                                    .Priority = CInt(Args(aCnt).ToString.Trim.Substring(3))
+                                If String.IsNullOrEmpty(Args(aCnt).Trim.Substring(3)) = False Then
+                                    .Priority = CInt(Args(aCnt).Trim.Substring(3))
                                 End If
 
                             Case "HT"
-                                If String.IsNullOrEmpty(Args(aCnt).ToString.Trim.Substring(3)) = False Then
-                                    .BodyIsHTML = CBool(Args(aCnt).ToString.Trim.Substring(3))
+                                If String.IsNullOrEmpty(Args(aCnt).Trim.Substring(3)) = False Then
+                                    .BodyIsHTML = CBool(Args(aCnt).Trim.Substring(3))
                                 End If
                             Case "SR"
-                                If String.IsNullOrEmpty(Args(aCnt).ToString.Trim.Substring(3)) = False Then
-                                    .SecurityRequiredAtSMTPServer = CBool(Args(aCnt).ToString.Trim.Substring(3))
+                                If String.IsNullOrEmpty(Args(aCnt).Trim.Substring(3)) = False Then
+                                    .SecurityRequiredAtSMTPServer = CBool(Args(aCnt).Trim.Substring(3))
                                 End If
 
                         End Select
