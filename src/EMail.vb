@@ -112,7 +112,6 @@ Public Class EMail
         ' caller instead of being logged.
         Dim msg As MailMessage = New MailMessage(msFrom, msToAddress)
         Dim s As String
-        Dim a As Attachment
 
         smtp = New SmtpClient(msSMTPServer)
         Try
@@ -129,8 +128,7 @@ Public Class EMail
                     ' Empty or Nothing paths are skipped. Any other path must name a readable
                     ' file, or the send is abandoned and logged.
                     If Not String.IsNullOrEmpty(s) Then
-                        a = New Attachment(s)
-                        .Attachments.Add(a)
+                        .Attachments.Add(New Attachment(s))
                     End If
                 Next
                 ' 1 maps to Low and 3 to High. Every other value, including 0 and 2, maps to
