@@ -9,12 +9,12 @@ Module Module1
 
     Public Sub WriteError(ByVal sStr As String)
 
-        Dim sFileNum As Integer
-        sFileNum = FreeFile()
+        Dim nFileNum As Integer
+        nFileNum = FreeFile()
         ' Output mode replaces the file, so only the latest message is kept.
-        FileOpen(sFileNum, Application.StartupPath & "\Errors\OlMailErr.txt", OpenMode.Output)
-        PrintLine(sFileNum, Now.ToString & "    " & sStr & "     " & Command())
-        FileClose(sFileNum)
+        FileOpen(nFileNum, Application.StartupPath & "\Errors\OlMailErr.txt", OpenMode.Output)
+        PrintLine(nFileNum, Now.ToString & "    " & sStr & "     " & Command())
+        FileClose(nFileNum)
 
     End Sub
 
