@@ -119,7 +119,7 @@ Public Class Form1
 
             With XMLWrite
 
-                'Set up for indènting and start document
+                'Set up for indenting and start document
                 .Formatting = Formatting.Indented
                 .WriteStartDocument(False)
 
